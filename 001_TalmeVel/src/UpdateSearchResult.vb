@@ -1,0 +1,5 @@
+Public Enum UpdateSearchResult
+    No
+    Yes
+    [Error]
+End Enum
