@@ -60,8 +60,6 @@ Public Class ReleaseList
     End Function
 
     Public Shared Function FromURL(ByVal url As String) As ReleaseList
-        Dim ser As New XmlSerializer(GetType(ReleaseList))
-
         Dim request As Net.WebRequest = Net.WebRequest.Create(url)
         request.Proxy = Net.WebRequest.GetSystemWebProxy()
         request.Proxy.Credentials = Net.CredentialCache.DefaultCredentials

@@ -210,7 +210,7 @@ Partial Public Class clsDownloadFile : Implements ICloneable
         Return mydownfile
     End Function
 
-    Private Function ICloneable_Clone() As Object Implements System.ICloneable.Clone
+    Private Function CloneMe() As Object Implements System.ICloneable.Clone
         Dim lpobj As clsDownloadFile = CType(Me.MemberwiseClone(), clsDownloadFile)
         ' The copy starts with an unknown size, so its first FileSize read queries the URL again.
         lpobj.FileSize = -1
