@@ -1,0 +1,69 @@
+Imports System.Net
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Serves the files of a dictionary on 127.0.0.1 for the tests; HEAD answers with the length only.
+''' </summary>
+Public Class TestServer
+    Implements IDisposable
+    Public ReadOnly Files As New Dictionary(Of String, Byte())
+    Public ReadOnly Url As String = "http://127.0.0.1:" & FreePort() & "/"
+    Private ReadOnly _Listener As New HttpListener
+
+    Public Sub New()
+        _Listener.Prefixes.Add(Url)
+        _Listener.Start()
+        Dim t As New Thread(AddressOf Serve) With {.IsBackground = True}
+        t.Start()
+    End Sub
+
+    Public Sub Add(ByVal name As String, ByVal text As String)
+        Files(name) = System.Text.Encoding.UTF8.GetBytes(text)
+    End Sub
+
+    ''' <summary>
+    ''' A port on 127.0.0.1 where nothing answers once this returns.
+    ''' </summary>
+    Public Shared Function FreePort() As Integer
+        Dim l As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        l.Start()
+        FreePort = CType(l.LocalEndpoint, IPEndPoint).Port
+        l.Stop()
+    End Function
+
+    Private Sub Serve()
+        Do
+            Try
+                Dim ctx As HttpListenerContext = _Listener.GetContext()
+                Dim data As Byte() = Nothing
+                If Files.TryGetValue(ctx.Request.Url.AbsolutePath.TrimStart("/"c), data) Then
+                    ctx.Response.ContentLength64 = data.Length
+                    If ctx.Request.HttpMethod <> "HEAD" Then ctx.Response.OutputStream.Write(data, 0, data.Length)
+                Else
+                    ctx.Response.StatusCode = 404
+                End If
+                ctx.Response.Close()
+            Catch ex As Exception
+                If Not _Listener.IsListening Then Exit Do
+            End Try
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' Lets the calling thread's messages run until done gives True, at most 30 seconds.
+    ''' </summary>
+    Public Shared Function WaitFor(ByVal done As Func(Of Boolean)) As Boolean
+        Dim limit As Date = Now.AddSeconds(30)
+        While Not done() AndAlso Now < limit
+            Application.DoEvents()
+            Thread.Sleep(10)
+        End While
+        Return done()
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _Listener.Close()
+    End Sub
+End Class
