@@ -15,8 +15,7 @@ Public Class TestServer
     Public Sub New()
         _Listener.Prefixes.Add(Url)
         _Listener.Start()
-        Dim t As New Thread(AddressOf Serve) With {.IsBackground = True}
-        t.Start()
+        _Listener.BeginGetContext(AddressOf Answer, Nothing)
     End Sub
 
     Public Sub Add(ByVal name As String, ByVal text As String)
@@ -33,22 +32,20 @@ Public Class TestServer
         l.Stop()
     End Function
 
-    Private Sub Serve()
-        Do
-            Try
-                Dim ctx As HttpListenerContext = _Listener.GetContext()
-                Dim data As Byte() = Nothing
-                If Files.TryGetValue(ctx.Request.Url.AbsolutePath.TrimStart("/"c), data) Then
-                    ctx.Response.ContentLength64 = data.Length
-                    If ctx.Request.HttpMethod <> "HEAD" Then ctx.Response.OutputStream.Write(data, 0, data.Length)
-                Else
-                    ctx.Response.StatusCode = 404
-                End If
-                ctx.Response.Close()
-            Catch ex As Exception
-                If Not _Listener.IsListening Then Exit Do
-            End Try
-        Loop
+    Private Sub Answer(ByVal request As IAsyncResult)
+        Dim data As Byte() = Nothing
+        Try
+            Dim ctx As HttpListenerContext = _Listener.EndGetContext(request)
+            _Listener.BeginGetContext(AddressOf Answer, Nothing)
+            If Files.TryGetValue(ctx.Request.Url.AbsolutePath.TrimStart("/"c), data) Then
+                ctx.Response.ContentLength64 = data.Length
+                If ctx.Request.HttpMethod <> "HEAD" Then ctx.Response.OutputStream.Write(data, 0, data.Length)
+            Else
+                ctx.Response.StatusCode = 404
+            End If
+            ctx.Response.Close()
+        Catch ex As Exception
+        End Try
     End Sub
 
     ''' <summary>

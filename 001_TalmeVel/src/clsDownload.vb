@@ -67,8 +67,11 @@ Public Class clsDownload
         Directory.Delete(DownloadDirectory, recursive)
     End Sub
     Private Sub _Current_DownloadProgressChanged(ByVal sender As Object, ByVal e As DownloadProgressChangedEventArgs) Handles _Current.DownloadProgressChanged
+        ' Without a synchronization context a late notice may come after the file has finished.
+        Dim running As clsDownloadFile = _Current
+        If running Is Nothing Then Exit Sub
         Dim received As Int64 = _BytesDone + e.BytesReceived
-        Dim args As New DownloadProgressEventArgs(CInt(received * 100 / Size), e.ProgressPercentage, _Current.FileName)
+        Dim args As New DownloadProgressEventArgs(CInt(received * 100 / Size), e.ProgressPercentage, running.FileName)
         args.BytesReceived = received
         args.Speed = CLng(received / Math.Max((Now - _Start).TotalSeconds, 0.001))
         RaiseEvent ProgressChanged(Me, args)

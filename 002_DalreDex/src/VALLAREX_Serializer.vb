@@ -374,7 +374,7 @@ Public Class VALLAREX_Serializer
 
                 Dim att_Name As XmlAttribute = ToAttribute(p.Name, "Name", doc)
                 Dim att_Size As XmlAttribute = ToAttribute(p.Size, "Size", doc)
-                Dim att_Style As XmlAttribute = ToAttribute([Enum].GetName(GetType(FontStyle), p.Style), "Style", doc)
+                Dim att_Style As XmlAttribute = ToAttribute(p.Style.ToString, "Style", doc)
 
                 ret.Attributes.Append(att_Name)
                 ret.Attributes.Append(att_Size)
