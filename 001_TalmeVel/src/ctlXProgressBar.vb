@@ -40,13 +40,13 @@ Public Class ctlXProgressBar
         End Get
         Set(ByVal value As Integer)
             If value < 0 Then
-                _Minimum = 0
+                value = 0
             End If
 
             If value > _Maximum Then
-                _Minimum = value
-                _Minimum = value
+                _Maximum = value
             End If
+            _Minimum = value
 
 
             If _Value < _Minimum Then
