@@ -52,14 +52,14 @@ Public Class AutoUpdate
             _CurrentVersion = value
         End Set
     End Property
+    ''' <summary>
+    ''' The version that IgnoreVersion stored, "None" while no version is ignored.
+    ''' </summary>
     <TypeConverter(GetType(IgnoredVersionConverter))> _
-    Public Property IgnoredVersion As String
+    Public ReadOnly Property IgnoredVersion As String
         Get
             Return VALLAREX_Serializer.DeSerialize(Of String)(IgnoredVersionFile, "None")
         End Get
-        Set(ByVal value As String)
-            If value = "None" Then ResetIgnoredVersion() Else IgnoreVersion(value)
-        End Set
     End Property
     Public Property Messages As UpdateMessages
         Get
