@@ -10,8 +10,9 @@ Public Class AutoUpdateTests
     <Fact>
     Sub SearchForUpdateTellsYesNoAndError()
         Using server As New TestServer
-            Dim list As ReleaseList = ReleaseList.FromString("2.0;" & server.Url & "setup.exe;Demo")
-            server.Add("list.txt", "2.0;" & server.Url & "setup.exe;Demo")
+            Dim line As String = "2.0;" & server.Url & "setup.exe;Demo"
+            Dim list As ReleaseList = ReleaseList.FromString(line)
+            server.Add("list.txt", line)
             server.Add("list.xml", list.ToXMLNode(New XmlDocument).OuterXml)
             list.Item(0).State = ReleaseState.Suspended
             server.Add("suspended.xml", list.ToXMLNode(New XmlDocument).OuterXml)
