@@ -44,7 +44,7 @@ Public Class AutoUpdateTests
             Dim updater As New AutoUpdate
             updater.ResetIgnoredVersion()
             Assert.Equal("None", updater.IgnoredVersion)
-            updater.IgnoreVersion("2.0")
+            updater.IgnoredVersion = "2.0"
             Assert.Equal("2.0", New AutoUpdate().IgnoredVersion)
             Assert.Equal(UpdateSearchResult.No, Search(server.Url & "list.txt", "1.0"))
             Call New AutoUpdate().ResetIgnoredVersion()

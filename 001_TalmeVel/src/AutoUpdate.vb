@@ -53,13 +53,17 @@ Public Class AutoUpdate
         End Set
     End Property
     ''' <summary>
-    ''' The version that IgnoreVersion stored, "None" while no version is ignored.
+    ''' The version that is not offered, "None" while none is ignored. Setting "None" calls ResetIgnoredVersion, any other text IgnoreVersion.
     ''' </summary>
+    <DefaultValue("None")> _
     <TypeConverter(GetType(IgnoredVersionConverter))> _
-    Public ReadOnly Property IgnoredVersion As String
+    Public Property IgnoredVersion As String
         Get
             Return VALLAREX_Serializer.DeSerialize(Of String)(IgnoredVersionFile, "None")
         End Get
+        Set(ByVal value As String)
+            If value = "None" Then ResetIgnoredVersion() Else IgnoreVersion(value)
+        End Set
     End Property
     Public Property Messages As UpdateMessages
         Get
