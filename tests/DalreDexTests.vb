@@ -8,10 +8,16 @@ Public Class DalreDexTests
         Dim items As New List(Of String) From {"a", "b"}
         For Each compression As Boolean In {False, True}
             Dim file As String = Path.Combine(_Dir, compression.ToString)
+            Serialize(compression, file, New List(Of String)(Enumerable.Repeat("longer", 100)))
             Serialize(compression, file, items)
             Assert.Equal(items, DeSerialize(Of List(Of String))(compression, file))
+            Serialize(compression, file & "new", items)
+            Assert.Equal(IO.File.ReadAllBytes(file & "new"), IO.File.ReadAllBytes(file))
         Next
         Assert.Empty(DeSerialize(Of List(Of String))(Path.Combine(_Dir, "missing")))
+        Dim other As String = Path.Combine(_Dir, "other")
+        Serialize(other, New Version(1, 2))
+        TestServer.CloseBoxes(Sub() Assert.Equal("none", DeSerialize(Of Object)(other, "none")))
     End Sub
 
     <Fact>
@@ -20,6 +26,8 @@ Public Class DalreDexTests
         XML.Serialize(file, New List(Of String) From {"a", "b"})
         Assert.Equal({"a", "b"}, XML.DeSerialize(Of List(Of String))(file))
         Assert.Empty(XML.DeSerialize(Of List(Of String))(Path.Combine(_Dir, "missing.xml")))
+        IO.File.WriteAllText(file, "<ArrayOfString><string>a</string>")
+        TestServer.CloseBoxes(Sub() Assert.Empty(XML.DeSerialize(Of List(Of String))(file)))
     End Sub
 
     <Fact>

@@ -60,6 +60,17 @@ Public Class TestServer
         Return done()
     End Function
 
+    ''' <summary>
+    ''' Runs action and closes each modal box that it opens.
+    ''' </summary>
+    Public Shared Sub CloseBoxes(ByVal action As Action)
+        Using t As New Windows.Forms.Timer With {.Interval = 50}
+            AddHandler t.Tick, Sub() Array.ForEach(Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray, Sub(f) f.Close())
+            t.Start()
+            action()
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         _Listener.Close()
     End Sub

@@ -8,17 +8,19 @@ Public Class VALLAREX_Serializer
 
     Public Shared Sub Serialize(Of T)(ByVal compression As Boolean, ByVal path As String, ByVal instance As T)
 
+        Dim st As Stream = Nothing
         Try
-            Dim st As Stream = New FileStream(path, FileMode.OpenOrCreate)
+            st = New FileStream(path, FileMode.Create)
             Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
             If compression Then
                 st = New IO.Compression.GZipStream(st, System.IO.Compression.CompressionMode.Compress)
             End If
             bf.Serialize(st, instance)
-            st.Close()
 
         Catch ex As Exception
             Windows.Forms.MessageBox.Show(ex.Message, Windows.Forms.Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If st IsNot Nothing Then st.Close()
         End Try
 
     End Sub
@@ -31,21 +33,24 @@ Public Class VALLAREX_Serializer
 
     Public Shared Function DeSerialize(Of T)(ByVal compression As Boolean, ByVal path As String, ByVal defaultInstance As T) As T
 
+        Dim st As Stream = Nothing
         Try
             If Not File.Exists(path) Then
                 Return defaultInstance
             End If
-            Dim st As Stream = New FileStream(path, FileMode.OpenOrCreate)
-            Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+            st = New FileStream(path, FileMode.OpenOrCreate)
+            Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter With {.Binder = New TypeBinder(GetType(T))}
             If compression Then
                 st = New IO.Compression.GZipStream(st, System.IO.Compression.CompressionMode.Decompress)
             End If
             Dim ret As T = bf.Deserialize(st)
-            st.Close()
             Return ret
 
         Catch ex As Exception
             Windows.Forms.MessageBox.Show(ex.Message, Windows.Forms.Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return defaultInstance
+        Finally
+            If st IsNot Nothing Then st.Close()
         End Try
 
     End Function
@@ -66,39 +71,80 @@ Public Class VALLAREX_Serializer
 
     End Function
 
+    ''' <summary>
+    ''' Lets the binary formatter make only the types that the expected type is built of: the
+    ''' type itself, its base types, generic arguments, array elements and serialized fields.
+    ''' </summary>
+    Private Class TypeBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+        Private ReadOnly _Types As New Dictionary(Of String, Type)
+
+        Public Sub New(ByVal expected As Type)
+            Add(expected)
+        End Sub
+
+        Private Sub Add(ByVal t As Type)
+            If t Is Nothing OrElse t.FullName Is Nothing OrElse _Types.ContainsKey(t.FullName) Then Return
+            _Types(t.FullName) = t
+            Add(t.BaseType)
+            Add(t.GetElementType())
+            For Each arg As Type In t.GetGenericArguments()
+                Add(arg)
+            Next
+            For Each f As Reflection.FieldInfo In t.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.DeclaredOnly)
+                If Not f.IsNotSerialized Then Add(f.FieldType)
+            Next
+        End Sub
+
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            Dim ret As Type = Nothing
+            If _Types.TryGetValue(typeName, ret) Then Return ret
+            ' A generic helper of the core library over allowed types, such as a dictionary's comparer.
+            If assemblyName = GetType(Object).Assembly.FullName Then ret = GetType(Object).Assembly.GetType(typeName)
+            If ret Is Nothing OrElse Not ret.IsGenericType OrElse Not Array.TrueForAll(ret.GetGenericArguments(), AddressOf _Types.ContainsValue) Then Throw New Runtime.Serialization.SerializationException(typeName)
+            Return ret
+        End Function
+
+    End Class
+
     Public Class XML
 
         Public Shared Sub Serialize(ByVal path As String, ByVal instance As Object)
 
+            Dim writer As StreamWriter = Nothing
             Try
                 Dim xs As New System.Xml.Serialization.XmlSerializer(instance.GetType())
-                Dim writer As StreamWriter = New StreamWriter(path)
+                writer = New StreamWriter(path)
                 xs.Serialize(writer, instance)
 
                 writer.Flush()
-                writer.Close()
 
             Catch ex As Exception
                 Windows.Forms.MessageBox.Show(ex.Message, Windows.Forms.Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                If writer IsNot Nothing Then writer.Close()
             End Try
 
         End Sub
 
         Public Shared Function DeSerialize(Of T)(ByVal path As String, ByVal defaultinstance As T) As T
 
+            Dim reader As StreamReader = Nothing
             Try
                 If Not File.Exists(path) Then
                     Return defaultinstance
                 End If
                 Dim xs As New System.Xml.Serialization.XmlSerializer(GetType(T))
-                Dim reader As StreamReader = New StreamReader(path)
+                reader = New StreamReader(path)
                 Dim rval As T = CType(xs.Deserialize(reader), T)
 
-                reader.Close()
                 Return rval
 
             Catch ex As Exception
                 Windows.Forms.MessageBox.Show(ex.Message, Windows.Forms.Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return defaultinstance
+            Finally
+                If reader IsNot Nothing Then reader.Close()
             End Try
 
         End Function
