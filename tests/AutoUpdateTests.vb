@@ -84,6 +84,13 @@ Public Class AutoUpdateTests
                 Assert.Equal("read me", File.ReadAllText(updater.Download.Files(1).LocalPath))
                 Assert.Equal(-1, updater.Release.Files(0).FileSize(True))
                 updater.Download.DeleteDownloadDirectory(True)
+                Dim label As Control = Find(dlg, "MessageLabel")
+                dlg.Close()
+                updater.DownloadUpdate()
+                updater.CancelDownload()
+                Assert.True(TestServer.WaitFor(Function() Not updater.IsBusy))
+                Assert.Equal(updater.Messages.ExitAndInstall, label.Text)
+                updater.Download.DeleteDownloadDirectory(True)
             End Using
         End Using
     End Sub

@@ -10,6 +10,7 @@ Public Class DownloadTests
         Assert.Equal("<File URL=""http://127.0.0.1/dir/setup.tar.gz"" />", plain.OuterXml)
         Dim f As clsDownloadFile = clsDownloadFile.FromXMLNode(New clsDownloadFile("http://127.0.0.1/a.exe") With {.FileSize = 5, .IsExecutable = True}.ToXMLNode(doc))
         Assert.Equal({"http://127.0.0.1/a.exe", "5", "True"}, {f.URL, f.FileSize(True).ToString, f.IsExecutable.ToString})
+        Assert.Equal(3000000000L, clsDownloadFile.FromXMLNode(New clsDownloadFile("x") With {.FileSize = 3000000000L}.ToXMLNode(doc)).FileSize(True))
         Assert.Equal(-1, clsDownloadFile.FromXMLNode(clsDownloadFile.FromXMLNode(plain).ToXMLNode(doc)).FileSize(True))
         Assert.Equal(-1, clsDownloadFile.FromXMLNode(ReleaseList.FromXML("<ReleaseList><Release><File URL=""x"" Length=""0"" /></Release></ReleaseList>").Item(0).Files(0).ToXMLNode(doc)).FileSize(True))
         Dim named As New clsDownloadFile("http://127.0.0.1/dir/setup.tar.gz")

@@ -40,6 +40,7 @@ Public Class HelpersTests
         Assert.Equal("1 kB", WebAid.FileSizeToString(1000, 0))
         Assert.Equal("5 MB", WebAid.FileSizeToString(5 * 1048576, 1))
         Assert.Equal(1.3.ToString & " MB", WebAid.FileSizeToString(1363149, 1))
+        Assert.Equal("2861 MB", WebAid.FileSizeToString(3000000000L, 1))
         Using server As New TestServer
             server.Add("a.txt", "hello")
             Assert.Equal(5, WebAid.WebFileSize(server.Url & "a.txt"))
@@ -68,5 +69,8 @@ Public Class HelpersTests
         Assert.Equal("C", bar.GetText)
         bar.Maximum = 5
         Assert.Equal({5, 5, 5}, {bar.Minimum, bar.Maximum, bar.Value})
+        bar.ShowPercentage = True
+        bar.Value = 7
+        Assert.Equal("P0%S", bar.GetText)
     End Sub
 End Class

@@ -547,14 +547,12 @@ Public Class WebAid
         wrq.Proxy.Credentials = _
         CredentialCache.DefaultCredentials
         wrq.Method = "GET"
-        Dim wresp As WebResponse = wrq.GetResponse
         ' StreamReader decodes as UTF-8 unless a byte order mark says otherwise; the charset
         ' in the response header is not used.
-        Dim strm As New IO.StreamReader(wresp.GetResponseStream)
-        Dim buffer As String = strm.ReadToEnd
-        strm.Close()
-        wresp.Close()
-        Return buffer
+        Using wresp As WebResponse = wrq.GetResponse, strm As New IO.StreamReader(wresp.GetResponseStream)
+            Dim buffer As String = strm.ReadToEnd
+            Return buffer
+        End Using
     End Function
 
     ''' <summary>
@@ -594,11 +592,9 @@ Public Class WebAid
     ''' <param name="FileSize">Dateigröße in Byte</param>
     ''' <param name="Digits">Genauigkeit</param>
     ''' <returns>Textrepräsentation der Dateigröße</returns>
-    Public Shared Function FileSizeToString(ByVal FileSize As Integer, ByVal Digits As Integer) As String
+    Public Shared Function FileSizeToString(ByVal FileSize As Long, ByVal Digits As Integer) As String
 
 
-        ' FileSize is an Integer, so sizes above Integer.MaxValue bytes (about 2 GB) must not
-        ' be passed in. The Long from WebFileSize has to be converted before calling this.
         Dim fl As Double = FileSize
         Dim Support As String
 

@@ -64,12 +64,10 @@ Public Class ReleaseList
         request.Proxy = Net.WebRequest.GetSystemWebProxy()
         request.Proxy.Credentials = Net.CredentialCache.DefaultCredentials
         request.Method = "GET"
-        Dim response As Net.WebResponse = request.GetResponse()
-        Dim reader As New IO.StreamReader(response.GetResponseStream)
-        Dim retVal As ReleaseList = FromStream(reader)
-        response.Close()
-        reader.Close()
-        Return retVal
+        Using response As Net.WebResponse = request.GetResponse(), reader As New IO.StreamReader(response.GetResponseStream)
+            Dim retVal As ReleaseList = FromStream(reader)
+            Return retVal
+        End Using
     End Function
     Public Shared Function FromFile(ByVal filename As String) As ReleaseList
         Dim resultList As New ReleaseList
@@ -185,11 +183,9 @@ Public Class ReleaseList
         request.Proxy = Net.WebRequest.GetSystemWebProxy()
         request.Proxy.Credentials = Net.CredentialCache.DefaultCredentials
         request.Method = "GET"
-        Dim response As Net.WebResponse = request.GetResponse()
-        Dim reader As New IO.StreamReader(response.GetResponseStream)
-        retVal = reader.ReadToEnd()
-        reader.Close()
-        response.Close()
+        Using response As Net.WebResponse = request.GetResponse(), reader As New IO.StreamReader(response.GetResponseStream)
+            retVal = reader.ReadToEnd()
+        End Using
         Return retVal
     End Function
 

@@ -142,11 +142,12 @@ Partial Public Class clsDownloadFile : Implements ICloneable
         ' The system proxy is given the default credentials before the transfer starts.
         _Client.Proxy.Credentials = CredentialCache.DefaultCredentials
         Try
-            ' Only errors raised while starting the download reach the message box. Errors during
-            ' the transfer arrive in FileDownloadCompleted through e.Error.
+            ' Errors raised while starting the download are shown in a message box and then, like
+            ' errors during the transfer, arrive in FileDownloadCompleted through e.Error.
             _Client.DownloadFileAsync(New Uri(_URL), _LocalPath)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            onFileDownloadCompleted(_Client, New AsyncCompletedEventArgs(ex, False, Nothing))
         End Try
     End Sub
     Public Sub Load()
@@ -155,6 +156,7 @@ Partial Public Class clsDownloadFile : Implements ICloneable
         _Client.Proxy.Credentials = CredentialCache.DefaultCredentials
         Try
             _Client.DownloadFile(_URL, _LocalPath)
+            _Downloaded = True
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
@@ -197,9 +199,9 @@ Partial Public Class clsDownloadFile : Implements ICloneable
                 Case "URL"
                     mydownfile.URL = att.Value
                 Case "Length"
-                    ' Length is parsed as Int32. The check uses FileSize(True) so it triggers no
+                    ' Length is parsed as Int64. The check uses FileSize(True) so it triggers no
                     ' web query, and values below 1 go back to unknown.
-                    mydownfile.FileSize = CType(att.Value, Int32)
+                    mydownfile.FileSize = CType(att.Value, Int64)
                     If mydownfile.FileSize(True) < 1 Then
                         mydownfile.FileSize = -1
                     End If

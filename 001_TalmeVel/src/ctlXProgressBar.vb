@@ -106,9 +106,9 @@ Public Class ctlXProgressBar
             Dim newValueRectangle As Rectangle = ClientRectangle
             Dim oldValueRectangle As Rectangle = ClientRectangle
 
-            percent = CSng((_Value - _Minimum)) / CSng(_Maximum - _Minimum)
+            percent = CSng((_Value - _Minimum)) / CSng(Math.Max(_Maximum - _Minimum, 1))
             newValueRectangle.Width = CInt(newValueRectangle.Width * percent)
-            percent = CSng((currValue - _Minimum)) / CSng(_Maximum - _Minimum)
+            percent = CSng((currValue - _Minimum)) / CSng(Math.Max(_Maximum - _Minimum, 1))
             oldValueRectangle.Width = CInt(oldValueRectangle.Width * percent)
             Dim updateRectangle As New Rectangle()
             If newValueRectangle.Width > oldValueRectangle.Width Then
@@ -228,6 +228,7 @@ Public Class ctlXProgressBar
 #Region "ÜberladeneMethoden"
 
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
+        MyBase.OnResize(e)
         Invalidate()
     End Sub
 
@@ -236,7 +237,7 @@ Public Class ctlXProgressBar
             Dim g As Graphics = .Graphics
 
             Dim progressBrush As New SolidBrush(_ProgressBarColor)
-            Dim percent As Single = CSng((_Value - _Minimum)) / CSng(_Maximum - _Minimum)
+            Dim percent As Single = CSng((_Value - _Minimum)) / CSng(Math.Max(_Maximum - _Minimum, 1))
             Dim progressRectangle As Rectangle = ClientRectangle
             progressRectangle.Width = CInt(progressRectangle.Width * percent)
             g.FillRectangle(progressBrush, progressRectangle)
@@ -250,7 +251,7 @@ Public Class ctlXProgressBar
             DrawString(g)
 
             progressBrush.Dispose()
-            g.Dispose()
+            MyBase.OnPaint(e)
         End With 'e
     End Sub
 
@@ -279,7 +280,7 @@ Public Class ctlXProgressBar
     ''' </summary>
     ''' <returns></returns>
     Public Function GetPercentage() As Single
-        Return CSng(CDbl((_Value - _Minimum)) / CDbl((_Maximum - _Minimum)) * 100)
+        Return CSng(CDbl((_Value - _Minimum)) / CDbl(Math.Max(_Maximum - _Minimum, 1)) * 100)
     End Function
 
     ''' <summary>
@@ -301,6 +302,7 @@ Public Class ctlXProgressBar
     Private Sub DrawSingleBorder(ByVal g As Graphics)
         Dim borderPen As New Pen(Brushes.Black, 0.25F)
         Dim lineWidth As Integer = CInt(borderPen.Width)
+        borderPen.Dispose()
         g.DrawLine(Pens.Black, New Point(ClientRectangle.Left, ClientRectangle.Top), New Point(ClientRectangle.Width - lineWidth, ClientRectangle.Top))
         g.DrawLine(Pens.Black, New Point(ClientRectangle.Left, ClientRectangle.Top), New Point(ClientRectangle.Left, ClientRectangle.Height - lineWidth))
         g.DrawLine(Pens.Black, New Point(ClientRectangle.Left, ClientRectangle.Height - lineWidth), New Point(ClientRectangle.Width - lineWidth, ClientRectangle.Height - lineWidth))
@@ -313,11 +315,15 @@ Public Class ctlXProgressBar
     ''' <param name="g"></param>
     Private Sub DrawString(ByVal g As Graphics)
         Dim textSize As SizeF = MeasureString(GetText())
-        g.DrawString(GetText(), Font, New SolidBrush(ForeColor), (Width - textSize.Width) / 2.0F, (Height - textSize.Height) / 2.0F)
+        Using textBrush As New SolidBrush(ForeColor)
+            g.DrawString(GetText(), Font, textBrush, (Width - textSize.Width) / 2.0F, (Height - textSize.Height) / 2.0F)
+        End Using
     End Sub
 
     Private Function MeasureString(ByVal measureText As String) As SizeF
-        Return Graphics.FromImage(New Bitmap(1, 1)).MeasureString(measureText, Font)
+        Using bmp As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(bmp)
+            Return g.MeasureString(measureText, Font)
+        End Using
     End Function
 
 #End Region

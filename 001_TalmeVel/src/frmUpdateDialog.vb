@@ -148,6 +148,11 @@ Public Class frmUpdateDialog
         _AutUpd.DownloadUpdate()
     End Sub
 
+    Private Sub frmUpdateDialog_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler _AutUpd.ProgressChanged, AddressOf xDownloadProgressChanged
+        RemoveHandler _AutUpd.DownloadFinished, AddressOf xDownloadComplete
+    End Sub
+
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click, tsmiFile_Cancel.Click
         If _AutUpd.IsBusy Then
             If MsgBox(_AutUpd.Messages.LikeToCancel, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
