@@ -386,20 +386,19 @@ Public Class UpdateMessages
     ''' not attached to it, so the caller has to append it.
     ''' </summary>
     Function ToXMLNode(ByVal doc As XmlDocument) As XmlNode
-        Dim UpdateMessages As XmlNode = doc.CreateElement("UpdateMessages")
+        Dim messagesNode As XmlNode = doc.CreateElement("UpdateMessages")
 
-        Dim _Type As Type = GetType(UpdateMessages)
+        Dim messagesType As Type = GetType(UpdateMessages)
 
-        For Each _Property As System.Reflection.PropertyInfo In _Type.GetProperties
+        For Each messageProperty As System.Reflection.PropertyInfo In messagesType.GetProperties
             ' Each public property becomes one child element named after the property, and
             ' FromXMLNode and FromXElement look properties up by that same name. Renaming a
             ' property therefore changes the file format, and older files would silently keep
             ' the default for it. Every property must hold a value here, because ToString is
             ' called on each one.
-            Dim _N As XmlNode = XML.Aid.ToNode(_Type.GetProperty(_Property.Name).GetValue(Me, Nothing).ToString, _Property.Name, doc)
-            UpdateMessages.AppendChild(_N)
+            messagesNode.AppendChild(XML.Aid.ToNode(messageProperty.GetValue(Me, Nothing).ToString, messageProperty.Name, doc))
         Next
-        Return UpdateMessages
+        Return messagesNode
     End Function
 
     ''' <summary>
@@ -407,7 +406,7 @@ Public Class UpdateMessages
     ''' </summary>
     Shared Function FromXMLNode(ByVal node As XmlNode) As UpdateMessages
         Dim rval As New UpdateMessages
-        Dim _Type As Type = GetType(UpdateMessages)
+        Dim messagesType As Type = GetType(UpdateMessages)
 
         For Each ChildNode As XmlNode In node.ChildNodes
 
@@ -416,7 +415,7 @@ Public Class UpdateMessages
                 ' An element with no matching property makes GetProperty return Nothing and
                 ' SetValue throw; the empty Catch skips it. Properties without an element keep
                 ' their initial texts, so a partial file still gives a complete set.
-                _Type.GetProperty(ChildNode.Name).SetValue(rval, Value, Nothing)
+                messagesType.GetProperty(ChildNode.Name).SetValue(rval, Value, Nothing)
             Catch ex As Exception
             End Try
 
@@ -426,7 +425,7 @@ Public Class UpdateMessages
 
     Shared Function FromXElement(ByVal node As IEnumerable(Of XElement)) As UpdateMessages
         Dim rval As New UpdateMessages
-        Dim _Type As Type = GetType(UpdateMessages)
+        Dim messagesType As Type = GetType(UpdateMessages)
 
         ' Elements gathers the child elements of every element in the sequence. If two of them
         ' share a name, the later one wins. Value is the concatenated text of the element and
@@ -435,7 +434,7 @@ Public Class UpdateMessages
 
             Try
                 Dim Value As String = ChildNode.Value
-                _Type.GetProperty(ChildNode.Name.LocalName).SetValue(rval, Value, Nothing)
+                messagesType.GetProperty(ChildNode.Name.LocalName).SetValue(rval, Value, Nothing)
             Catch ex As Exception
             End Try
 
@@ -550,8 +549,7 @@ Public Class WebAid
         ' StreamReader decodes as UTF-8 unless a byte order mark says otherwise; the charset
         ' in the response header is not used.
         Using wresp As WebResponse = wrq.GetResponse, strm As New IO.StreamReader(wresp.GetResponseStream)
-            Dim buffer As String = strm.ReadToEnd
-            Return buffer
+            Return strm.ReadToEnd
         End Using
     End Function
 
@@ -596,7 +594,7 @@ Public Class WebAid
 
 
         Dim fl As Double = FileSize
-        Dim Support As String
+        Dim sizeText As String
 
         ' 1048576 bytes is 1024 × 1024. Anything below that is shown in kB and everything else
         ' in MB, with no GB step. For example, 1536 bytes with Digits 1 gives 1.5 kB, and
@@ -607,13 +605,13 @@ Public Class WebAid
             fl = Math.Round(fl / 1024, Digits)
             ' ToString uses the current culture, so the decimal separator varies, for example
             ' "1,5 kB" on a German system.
-            Support = fl.ToString & " kB"
+            sizeText = fl.ToString & " kB"
         Else
             fl = Math.Round(fl / 1024 / 1024, Digits)
-            Support = fl.ToString & " MB"
+            sizeText = fl.ToString & " MB"
         End If
 
-        Return Support
+        Return sizeText
 
     End Function
 End Class
