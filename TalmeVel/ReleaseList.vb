@@ -65,8 +65,7 @@ Public Class ReleaseList
         request.Proxy.Credentials = Net.CredentialCache.DefaultCredentials
         request.Method = "GET"
         Using response As Net.WebResponse = request.GetResponse(), reader As New IO.StreamReader(response.GetResponseStream)
-            Dim retVal As ReleaseList = FromStream(reader)
-            Return retVal
+            Return FromStream(reader)
         End Using
     End Function
     Public Shared Function FromFile(ByVal filename As String) As ReleaseList
@@ -100,8 +99,7 @@ Public Class ReleaseList
     End Function
 
     Public Shared Function FromTextFile(ByVal url As String) As ReleaseList
-        Dim fileContent As String = ReleaseList.ReadInternetTextFile(url)
-        Return ReleaseList.FromString(fileContent)
+        Return FromString(ReadInternetTextFile(url))
     End Function
 
     Public Shared Function FromString(ByVal content As String) As ReleaseList
@@ -177,16 +175,13 @@ Public Class ReleaseList
     End Sub
 
     Public Shared Function ReadInternetTextFile(ByVal url As String) As String
-        Dim retVal As String
-
         Dim request As Net.WebRequest = Net.WebRequest.Create(url)
         request.Proxy = Net.WebRequest.GetSystemWebProxy()
         request.Proxy.Credentials = Net.CredentialCache.DefaultCredentials
         request.Method = "GET"
         Using response As Net.WebResponse = request.GetResponse(), reader As New IO.StreamReader(response.GetResponseStream)
-            retVal = reader.ReadToEnd()
+            Return reader.ReadToEnd()
         End Using
-        Return retVal
     End Function
 
 #End Region
