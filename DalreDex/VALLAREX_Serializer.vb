@@ -43,8 +43,7 @@ Public Class VALLAREX_Serializer
             If compression Then
                 st = New IO.Compression.GZipStream(st, System.IO.Compression.CompressionMode.Decompress)
             End If
-            Dim ret As T = bf.Deserialize(st)
-            Return ret
+            Return bf.Deserialize(st)
 
         Catch ex As Exception
             Windows.Forms.MessageBox.Show(ex.Message, Windows.Forms.Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -136,9 +135,7 @@ Public Class VALLAREX_Serializer
                 End If
                 Dim xs As New System.Xml.Serialization.XmlSerializer(GetType(T))
                 reader = New StreamReader(path)
-                Dim rval As T = CType(xs.Deserialize(reader), T)
-
-                Return rval
+                Return CType(xs.Deserialize(reader), T)
 
             Catch ex As Exception
                 Windows.Forms.MessageBox.Show(ex.Message, Windows.Forms.Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -167,8 +164,7 @@ Public Class VALLAREX_Serializer
                     If att.Name = "Width" Then w = CSng(att.Value)
                     If att.Name = "Height" Then h = CSng(att.Value)
                 Next
-                Dim ret As New RectangleF(x, y, w, h)
-                Return ret
+                Return New RectangleF(x, y, w, h)
 
             End Function
 
@@ -182,8 +178,7 @@ Public Class VALLAREX_Serializer
                     If att.Name = "Width" Then w = CInt(att.Value)
                     If att.Name = "Height" Then h = CInt(att.Value)
                 Next
-                Dim ret As New Rectangle(x, y, w, h)
-                Return ret
+                Return New Rectangle(x, y, w, h)
 
             End Function
 
@@ -195,8 +190,7 @@ Public Class VALLAREX_Serializer
                     If att.Name = "X" Then x = CSng(att.Value)
                     If att.Name = "Y" Then y = CSng(att.Value)
                 Next
-                Dim ret As New PointF(x, y)
-                Return ret
+                Return New PointF(x, y)
 
             End Function
 
@@ -208,8 +202,7 @@ Public Class VALLAREX_Serializer
                     If att.Name = "X" Then x = CSng(att.Value)
                     If att.Name = "Y" Then y = CSng(att.Value)
                 Next
-                Dim ret As New Point(CInt(x), CInt(y))
-                Return ret
+                Return New Point(CInt(x), CInt(y))
 
             End Function
 
@@ -223,9 +216,7 @@ Public Class VALLAREX_Serializer
                     If att.Name = "Height" Then h = CSng(att.Value)
 
                 Next
-                Dim ret As New SizeF(w, h)
-
-                Return ret
+                Return New SizeF(w, h)
 
             End Function
 
@@ -239,9 +230,7 @@ Public Class VALLAREX_Serializer
                     If att.Name = "Height" Then h = CSng(att.Value)
 
                 Next
-                Dim ret As New Size(CInt(w), CInt(h))
-
-                Return ret
+                Return New Size(CInt(w), CInt(h))
 
             End Function
 
@@ -249,7 +238,7 @@ Public Class VALLAREX_Serializer
 
                 Dim Name As String = GetAttribute(node, "Name").Value
                 Dim Size As Single = CSng(GetAttribute(node, "Size").Value)
-                Dim Style As FontStyle = CInt([Enum].Parse(GetType(FontStyle), GetAttribute(node, "Style").Value))
+                Dim Style As FontStyle = [Enum].Parse(GetType(FontStyle), GetAttribute(node, "Style").Value)
                 Return New Font(Name, Size, Style)
 
             End Function
