@@ -280,7 +280,7 @@ Public Class ctlXProgressBar
     ''' </summary>
     ''' <returns></returns>
     Public Function GetPercentage() As Single
-        Return CSng(CDbl((_Value - _Minimum)) / CDbl(Math.Max(_Maximum - _Minimum, 1)) * 100)
+        Return CSng((_Value - _Minimum) / Math.Max(_Maximum - _Minimum, 1) * 100)
     End Function
 
     ''' <summary>
