@@ -19,7 +19,7 @@ Public Class clsDownloadFileList
                     Dim s As Long
                     s = 0
                     For Each f As clsDownloadFile In Me
-                        ' A file whose size is still negative counts as DefaultFileSize (1 MiB). For example, sizes
+                        ' A file whose size is still negative counts as 1 MiB. For example, sizes
                         ' 500, -1 and 2000 give 500 + 1048576 + 2000 = 1051076. Reading FileSize
                         ' here may query the web.
                         s += If(f.FileSize < 0, clsDownloadFile.DefaultFileSize, f.FileSize)
